@@ -1,0 +1,6 @@
+''' <summary>
+''' No code of its own; the XAML provides only an empty LayoutRoot grid.
+''' </summary>
+Public Class frmPreview
+
+End Class
