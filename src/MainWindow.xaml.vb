@@ -1446,8 +1446,8 @@ Public Class MainWindow
             Dim Index As Integer = -1
             Dim j As Integer
 
-            ' Each pass adds one grid row. Row 0 of each grid holds the column headers, and data
-            ' rows read TheGrid at i − 1.
+            ' Each pass adds one grid row, and a pass that starts a new grid adds its header row
+            ' first. Row 0 of each grid holds the column headers, and data rows read TheGrid at i − 1.
             For i = 0 To Me.grdResults.Items.Count - 1 'Gets the DataGrid index -1 for each row
                 Index = Index + 1
 
@@ -1518,7 +1518,8 @@ Public Class MainWindow
 
                     Next j
 
-                    If Not (Index / 45 = Index \ 45 And Index <> 0) Then Exit Do
+                    ' After a new grid's header row, the loop goes round once more for the data row.
+                    If Not (Index = 0 And i <> 0) Then Exit Do
 
                     Line = New Shapes.Line
                     Grid.SetColumn(Line, j - 1)

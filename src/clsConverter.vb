@@ -309,9 +309,9 @@ Public Class clsConverter
         End If
         If WhatConv.ToLower = "yd³-mm³" Then
             If Reverse = False Then
-                x = (x * 0.76456) * 1728
+                x = (x * 0.76456) * 1000000000
             Else
-                x = (x / 0.76456) / 1728
+                x = (x / 0.76456) / 1000000000
             End If
             Decimals = 5
         End If
@@ -381,9 +381,9 @@ Public Class clsConverter
         End If
         If WhatConv.ToLower = "lb/yd³-kg/m³" Then
             If Reverse = False Then
-                x = x * 0.00582
+                x = x * 0.593276
             Else
-                x = x / 0.00582
+                x = x / 0.593276
             End If
             Decimals = 5
         End If
