@@ -314,7 +314,7 @@ Public Class MainWindow
         Window.DragMove()
     End Sub
     Private Sub Label_MouseDown(sender As Object, e As System.Windows.Input.MouseButtonEventArgs)
-        Window.DragMove()
+        If e.ChangedButton = MouseButton.Left Then Window.DragMove()
     End Sub
     'Theses handle the calculation events when a textbox value observes a change
     Private Sub txtEnergy_TextChanged(sender As Object, e As System.Windows.Controls.TextChangedEventArgs)

@@ -43,8 +43,8 @@ Partial Public Class frmCalculator
     ''' rectangle.
     ''' </summary>
     Private Sub Label_MouseDown(ByVal sender As System.Object, ByVal e As System.Windows.Input.MouseButtonEventArgs)
-        'Moves the window by dragging
-        Window.DragMove()
+        'Moves the window by dragging with the left button, the only one DragMove accepts
+        If e.ChangedButton = MouseButton.Left Then Window.DragMove()
     End Sub
 
     Private Sub CloseButton_MouseDown(ByVal sender As System.Object, ByVal e As System.Windows.Input.MouseButtonEventArgs)

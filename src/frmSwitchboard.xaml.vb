@@ -1,8 +1,8 @@
 Public Class frmSwitchboard
 
     Private Sub Label_MouseDown(sender As Object, e As MouseButtonEventArgs)
-        ' Window is this form's x:Name, not the WPF type.
-        Call Window.DragMove()
+        ' Window is this form's x:Name, not the WPF type. DragMove needs the left button down.
+        If e.ChangedButton = MouseButton.Left Then Call Window.DragMove()
     End Sub
 
     Private Sub CloseButton_MouseDown(sender As Object, e As MouseButtonEventArgs)
