@@ -10,7 +10,8 @@ Partial Public Class ctlCalculatorButton
     ''' </summary>
     Private m_ButtonText As String = ""
     Public Shared ButtonTextProperty As DependencyProperty = _
-        DependencyProperty.Register("Text", GetType(String), GetType(ctlCalculatorButton))
+        DependencyProperty.Register("ButtonText", GetType(String), GetType(ctlCalculatorButton), _
+        New PropertyMetadata("", AddressOf ButtonTextChanged))
 #End Region
 
 
@@ -20,11 +21,19 @@ Partial Public Class ctlCalculatorButton
             Return m_ButtonText
         End Get
         Set(ByVal value As String)
-            m_ButtonText = value
-            ' Setting the caption also copies it to LabelText, so the label shows it at once.
-            LabelText.Content = value
+            SetValue(ButtonTextProperty, value)
         End Set
     End Property
+
+    ''' <summary>
+    ''' Markup, bindings and styles set the caption through ButtonTextProperty, so it is copied here.
+    ''' </summary>
+    Private Shared Sub ButtonTextChanged(ByVal d As DependencyObject, ByVal e As DependencyPropertyChangedEventArgs)
+        Dim CalcButton As ctlCalculatorButton = d
+        CalcButton.m_ButtonText = e.NewValue
+        ' Setting the caption also copies it to LabelText, so the label shows it at once.
+        CalcButton.LabelText.Content = e.NewValue
+    End Sub
 #End Region
 
 End Class

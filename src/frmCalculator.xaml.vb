@@ -16,7 +16,10 @@ Partial Public Class frmCalculator
     ''' result.
     ''' </summary>
     Private m_Op As String = ""
-    Private m_Val2 As String
+    ''' <summary>
+    ''' The second operand as typed. "" until its first digit, so that digit clears the display.
+    ''' </summary>
+    Private m_Val2 As String = ""
 
 
     ''' <summary>
@@ -72,9 +75,9 @@ Partial Public Class frmCalculator
     End Sub
 
     Public Sub DoKeyPress(ByVal KeyPressed As String)
-        ' A lone "0" is only a placeholder, so it is cleared before any key is handled. Typing 5
-        ' then shows "5" rather than "05".
-        If txtResult.Text = "0" Then
+        ' A lone "0" is only a placeholder, so it is cleared before any key other than an
+        ' operator or "=", which read it as an operand. Typing 5 then shows "5" rather than "05".
+        If txtResult.Text = "0" And InStr("/+-*=", KeyPressed) = 0 Then
             txtResult.Text = ""
         End If
 
@@ -83,7 +86,7 @@ Partial Public Class frmCalculator
                 ' After an operator the display still shows the first operand, because m_Val1 was
                 ' copied from it. The first digit typed then starts the second operand on an empty
                 ' display.
-                If m_Val1 <> "" And m_Op <> "" And m_Val1 = txtResult.Text Then
+                If m_Val1 <> "" And m_Op <> "" And m_Val2 = "" Then
                     txtResult.Text = ""
                 End If
 
@@ -101,6 +104,7 @@ Partial Public Class frmCalculator
                 Else
                     txtResult.Text = txtResult.Text & KeyPressed
                 End If
+                m_Val2 = txtResult.Text
 
             Case "C"
                 ClearCalculator()
@@ -111,6 +115,7 @@ Partial Public Class frmCalculator
                 If m_Val1 <> "" Then DoCalculatorEquals()
                 m_Val1 = txtResult.Text
                 m_Op = KeyPressed
+                m_Val2 = ""
 
             Case "="
                 DoCalculatorEquals()
