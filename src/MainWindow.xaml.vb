@@ -148,19 +148,21 @@ Public Class MainWindow
                 MaxPotential.Text = 100100
                 MaxBPM.Text = 35
                 txtAnvilMass.Text = 3750
-            Case "Other (Non-Telmevan)"
+            Case "OTHER (NON-TELMEVAN)"
                 RamMass.Text = ""
                 MaxPotential.Text = ""
                 MaxBPM.Text = 35
                 txtAnvilMass.Text = ""
+                ' The cleared boxes are left for the user to fill, with nothing to compute or convert.
+                Exit Sub
         End Select
 
         Dim factor As Single = 0
-        factor = 9.056255969
+        factor = 8.75625
 
         Dim Mass As Single = 0
-        ' The table's potential is replaced by ram mass × this fixed factor, and MaxBPM is then
-        ' set to 40. For example, a ram of 2000 lb gives 18113 ft·lb.
+        ' The table's potential is replaced by ram mass × this fixed factor, 14490 / 40² − 0.3, and
+        ' MaxBPM is then set to 40. For example, a ram of 2000 lb gives 17513 ft·lb.
         Mass = factor * CSng(RamMass.Text)
         MaxPotential.Text = Format(Mass, "###################0")
         MaxBPM.Text = 40
@@ -286,7 +288,7 @@ Public Class MainWindow
                 LowerBPM = 60
                 UpperBPM_Colored = 38
                 LowerBPM_Colored = 45
-            Case "Other (Non-Telmevan)"
+            Case "OTHER (NON-TELMEVAN)"
                 RamMass.Text = ""
                 MaxPotential.Text = ""
                 MaxBPM.Text = 35
@@ -1946,9 +1948,9 @@ Public Class MainWindow
                 If CanCalc = True Then
                     Dim PotentialPerRamWeight As Single
                     'convert BPM to potential per lbs
-                    PotentialPerRamWeight = 14490.000000000002 / (BPM ^ 2)
-                    ' Potential = W × 14490 / BPM². For example, 2000 lb at 40 bpm gives 2000 ×
-                    ' 9.056 = 18113 ft·lb.
+                    PotentialPerRamWeight = 14490.000000000002 / (BPM ^ 2) - 0.3
+                    ' Potential = W × (14490 / BPM² − 0.3), the inverse of the BPM formula. For
+                    ' example, 2000 lb at 40 bpm gives 2000 × 8.756 = 17513 ft·lb.
                     Potential = Math.Round(RamWeight * PotentialPerRamWeight, 0)
                     m_Loaded = False
                     ' CalcMetric True means imperial here, so the ft·lb value is written directly.
@@ -2026,7 +2028,11 @@ Public Class MainWindow
         ' value leaves the model selection as it is.
         If CType(sender, TextBox).Name.ToLower = "rammass" Or CType(sender, TextBox).Name.ToLower = "txtanvilmass" Then
             If CType(sender, TextBox).Text <> m_EntryValue Then
+                ' m_Loaded is cleared so the "Other" entry does not refill and clear the boxes just
+                ' edited.
+                m_Loaded = False
                 cmbHammer.SelectedIndex = cmbHammer.Items().Count - 1
+                m_Loaded = True
             End If
         End If
     End Sub
