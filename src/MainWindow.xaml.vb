@@ -736,11 +736,11 @@ Public Class MainWindow
 
 
                     'limit to 200 values
-                    If Math.Abs(Load - MaxLoad) / TxtIncrement.Text > 200 Then
-                        ' Widens the step so one run yields about 200 rows at most. For example, 1
-                        ' to 500 with an increment of 1 gives 499 > 200, so the step becomes
-                        ' 2.495.
-                        Mult_Load = Math.Abs(Load - MaxLoad) / 200
+                    If Math.Abs(Load - MaxLoad) / Math.Abs(Mult_Load) > 200 Then
+                        ' Widens the step so one run yields about 200 rows at most, keeping its
+                        ' direction. For example, 1 to 500 with an increment of 1 gives 499 > 200,
+                        ' so the step becomes 2.495.
+                        Mult_Load = (MaxLoad - Load) / 200
                     End If
 
                     ToggleMinMax = 0
@@ -861,10 +861,11 @@ Public Class MainWindow
                     End If
 
                     ' 20 blows is the refusal limit used throughout. A minimum at or above it
-                    ' stops the run with the grid already cleared and the status message not
-                    ' updated.
+                    ' stops the run with the grid already cleared, as a failed calculation.
                     If Load >= 20 Then
                         MsgBox("20 blows per inch is considered to be practical refusal.  You have entered a minimum value that exceeds this.")
+                        Me.txtMessage.Text = "Hiley calculations could not be performed."
+                        m_WasCalculated = False
                         Exit Sub
                     End If
                     Dim MaxLoadWeight As Single = 0
@@ -1076,9 +1077,9 @@ Public Class MainWindow
         'Get the Chars that are at the end of the designation
         If InStr(PileDesignation.ToLower, "x") <> 0 Then
             pos2 = InStr(PileDesignation.ToLower, "x")
-            ' A trailing x gives a weight of 0 and leaves PileSize unchanged.
-            If pos2 < Len(PileDesignation) Then
-                ' The text after the x must convert to a number, or this assignment throws.
+            ' A trailing x, or text after it that is not a number, gives a weight of 0 and leaves
+            ' PileSize unchanged.
+            If pos2 < Len(PileDesignation) AndAlso IsNumeric(Strings.Right(PileDesignation, Len(PileDesignation) - pos2)) Then
                 WeightPerFoot = (Strings.Right(PileDesignation, Len(PileDesignation) - pos2))
             Else
                 WeightPerFoot = 0
@@ -1654,7 +1655,7 @@ Public Class MainWindow
             lblSteelThk.Content = Replace(lblSteelThk.Content, ", mm", ", in")
             lblSteelPileWeight.Content = Replace(lblSteelPileWeight.Content, ", kg", ", lbs")
             lblHPileWeight.Content = Replace(lblHPileWeight.Content, ", kg", ", lbs")
-            lblPileWeight_O.Content = Replace(lblHPileWeight.Content, ", kg", ", lbs")
+            lblPileWeight_O.Content = Replace(lblPileWeight_O.Content, ", kg", ", lbs")
             lblPileArea_H.Content = Replace(lblPileArea_H.Content, ", mm²", ", in²")
             lblConcreteOD.Content = Replace(lblConcreteOD.Content, ", mm", ", in")
             lblConcreteWeight.Content = Replace(lblConcreteWeight.Content, ", kg/m³", ", pcf")
@@ -1690,7 +1691,7 @@ Public Class MainWindow
             lblSteelThk.Content = Replace(lblSteelThk.Content, ", in", ", mm")
             lblSteelPileWeight.Content = Replace(lblSteelPileWeight.Content, ", lbs", ", kg")
             lblHPileWeight.Content = Replace(lblHPileWeight.Content, ", lbs", ", kg")
-            lblPileWeight_O.Content = Replace(lblHPileWeight.Content, ", lbs", ", kg")
+            lblPileWeight_O.Content = Replace(lblPileWeight_O.Content, ", lbs", ", kg")
             lblPileArea_H.Content = Replace(lblPileArea_H.Content, ", in²", ", mm²")
             lblConcreteOD.Content = Replace(lblConcreteOD.Content, ", in", ", mm")
             lblConcreteWeight.Content = Replace(lblConcreteWeight.Content, ", pcf", ", kg/m³")
