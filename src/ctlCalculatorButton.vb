@@ -6,9 +6,8 @@ Partial Public Class ctlCalculatorButton
 
 #Region "Class Globals"
     ''' <summary>
-    ''' Starts empty so the getter never returns Nothing.
+    ''' Defaults to empty so the getter never returns Nothing.
     ''' </summary>
-    Private m_ButtonText As String = ""
     Public Shared ButtonTextProperty As DependencyProperty = _
         DependencyProperty.Register("ButtonText", GetType(String), GetType(ctlCalculatorButton), _
         New PropertyMetadata("", AddressOf ButtonTextChanged))
@@ -18,7 +17,7 @@ Partial Public Class ctlCalculatorButton
 #Region "Class Properties"
     Public Property ButtonText() As String
         Get
-            Return m_ButtonText
+            Return GetValue(ButtonTextProperty)
         End Get
         Set(ByVal value As String)
             SetValue(ButtonTextProperty, value)
@@ -26,11 +25,10 @@ Partial Public Class ctlCalculatorButton
     End Property
 
     ''' <summary>
-    ''' Markup, bindings and styles set the caption through ButtonTextProperty, so it is copied here.
+    ''' Markup, bindings and styles set the caption through ButtonTextProperty, so the label follows it here.
     ''' </summary>
     Private Shared Sub ButtonTextChanged(ByVal d As DependencyObject, ByVal e As DependencyPropertyChangedEventArgs)
         Dim CalcButton As ctlCalculatorButton = d
-        CalcButton.m_ButtonText = e.NewValue
         ' Setting the caption also copies it to LabelText, so the label shows it at once.
         CalcButton.LabelText.Content = e.NewValue
     End Sub
