@@ -330,7 +330,6 @@ Public Class MainWindow
         ' Engineering News set: s = 2E/R − 0.1 in, with E in ft·lb and R in lb. Metric entries are
         ' converted to imperial first, and only the outputs are converted back.
         If m_Loaded = False Then Exit Sub
-        Dim CalcMetric As Boolean
         Dim metric As Boolean = optMetric.IsChecked
         Dim txtEnergyvalue As Single = 0 'Joules
         Dim txtCapacityvalue As Single = 0 'kN
@@ -373,12 +372,7 @@ Public Class MainWindow
                 ' count.
                 txtBlows.Text = "N/A"
             Else
-                'see previous comment about output converting
-                If metric = True Then
-                    txtBlows.Text = Format(1 / txtPenetrationValue, "###########0.0")
-                Else
-                    txtBlows.Text = Format(1 / txtPenetrationValue, "###########0.0")
-                End If
+                txtBlows.Text = Format(1 / txtPenetrationValue, "###########0.0")
                 m_WasCalculated = True
             End If
         Else
@@ -526,14 +520,6 @@ Public Class MainWindow
             ConvertInputs = 0
             Exit Function
         End If
-        Dim CalcMetric As Boolean = True
-
-        If optMetric.IsChecked Then
-            CalcMetric = False
-        Else
-            CalcMetric = True
-        End If
-
         Dim objConv As New clsConverter
         objConv.ValueToConvert = value
         objConv.WhatConv = WhatConversion
@@ -570,7 +556,6 @@ Public Class MainWindow
         Dim BlowWeight As Single = 0    'lbs (w1)
         Dim PileWeight As Single = 0    'lbs
         Dim CoeffR As Single = 0    'Coeff of restitution (e)
-        Dim Penetration As Single
         Dim Rebound As Single = 0   'inches (h2)
         Dim HammerBPM As Single = 0    'bpm hammer manufacturer's
         Dim CanCalc As Boolean = True
@@ -591,7 +576,6 @@ Public Class MainWindow
         CalculatePileWeight()
         'Coeff Restitution
         CoeffR = 0
-        Penetration = 0
         Dim CR As String = ""
         If txtCoefficient.SelectedItem IsNot Nothing Then
             CR = txtCoefficient.SelectedItem.content
@@ -667,8 +651,6 @@ Public Class MainWindow
             ' result lies between W/(W+P) and 1.
             Efficiency = (((BlowWeight + ((m_PileWeight + PileWeight) * CoeffR ^ 2)) / (BlowWeight + (m_PileWeight + PileWeight))))
             m_Efficiency = Efficiency
-            Dim PenetrationInch As Single = 0  'h1
-            Dim D20 As Single = 0
             Dim Potential As Single  'w1·h1
             'Max Potential
             Potential = 0
@@ -680,7 +662,6 @@ Public Class MainWindow
             End If
             'Multiple plugs variables
             Dim Multi_Penetration As Single = 0
-            Dim Multi_PenetrationMM As Single = 0
             'form variables
             Dim Mult_Load As Single = 1
             Dim Load As Single = 0
@@ -767,8 +748,6 @@ Public Class MainWindow
                             ' working mode Q is the working load.
                             Rebound = ((2 * ToggleMinMax * Length) / m_PileArea) / 29000000
                         End If
-                        D20 = (14490 / HammerBPM ^ 2)
-                        Penetration = D20
                         'divide the potential (w1·h1) by the load, then subtract half the Rebound as the ram only gets half way the the plug
                         Dim EnergyPerLoad As Single = (Potential * Efficiency * HammerEfficiency) / UltimateLoad
                         ' The set in feet is the energy per pound of load minus half the rebound
@@ -777,7 +756,6 @@ Public Class MainWindow
                         ' 0.95 in per blow or about 1.05 blows/in.
                         Dim SetFeet As Single = EnergyPerLoad - (Rebound / 12) / 2
                         Multi_Penetration = SetFeet * 12
-                        Multi_PenetrationMM = SetFeet * 10 * 12
 
                         'Now set the values in the screen
                         If 1 / Multi_Penetration >= 10 And 1 / Multi_Penetration < 20 Then
@@ -849,8 +827,6 @@ Public Class MainWindow
                     Dim c As Single
                     Dim X1 As Single
                     Dim X2 As Single
-                    Load = Load
-                    MaxLoad = MaxLoad
 
                     ' Pile-set rows always run in ascending blows, with a positive step.
                     If MaxLoad < Load Then
@@ -868,16 +844,12 @@ Public Class MainWindow
                         m_WasCalculated = False
                         Exit Sub
                     End If
-                    Dim MaxLoadWeight As Single = 0
 
                     For BlowsPerInch = Load To MaxLoad + (Mult_Load / 2) Step Mult_Load
 
                         ' RQD is the set in inches per blow. For example, 4 blows/in gives 0.25
                         ' in.
                         RQD = 1 / BlowsPerInch
-
-                        D20 = (14490 / HammerBPM ^ 2)
-                        Penetration = D20
 
                         'next segment of code calculates the rebound based on the working loder formula found at http://co.odot.state.co.us/designsupport/Bridge_Notes/Geotech/WorkingStressDesign.pdf
 
@@ -899,8 +871,6 @@ Public Class MainWindow
                             ' the discriminant exceeds b², so X1 is the positive root whenever the
                             ' energy is positive.
                             c = -12 * Potential * Efficiency * HammerEfficiency
-                            X1 = 0
-                            X2 = 0
                             X1 = (-b + Math.Sqrt(b ^ 2 - 4 * A * c)) / (2 * A)
                             X2 = (-b - Math.Sqrt(b ^ 2 - 4 * A * c)) / (2 * A)
                             'Assign the vaild answer
@@ -909,7 +879,6 @@ Public Class MainWindow
                             Else
                                 PU2 = X2
                             End If
-                            MaxLoadWeight = PU2 / 3
 
                             ' Recomputes the rebound from the solved load. HPWD and PU2 below then
                             ' reproduce the same root, so the displayed load and rebound agree
@@ -928,7 +897,6 @@ Public Class MainWindow
                         PU2 = (Potential * Efficiency * HammerEfficiency) / HPWD
 
                         Multi_Penetration = RQD
-                        Multi_PenetrationMM = Multi_Penetration * 10
 
                         'determine if it will be sent to the output
                         If BlowsPerInch >= 10 And BlowsPerInch < 20 Then
@@ -1072,7 +1040,6 @@ Public Class MainWindow
         Dim ff As Integer = 0
         Dim pos2 As Integer = 0
         Dim TextGV As String = ""
-        Dim NumberGV As Boolean = False
 
         'Get the Chars that are at the end of the designation
         If InStr(PileDesignation.ToLower, "x") <> 0 Then
@@ -1080,7 +1047,7 @@ Public Class MainWindow
             ' A trailing x, or text after it that is not a number, gives a weight of 0 and leaves
             ' PileSize unchanged.
             If pos2 < Len(PileDesignation) AndAlso IsNumeric(Strings.Right(PileDesignation, Len(PileDesignation) - pos2)) Then
-                WeightPerFoot = (Strings.Right(PileDesignation, Len(PileDesignation) - pos2))
+                WeightPerFoot = Strings.Right(PileDesignation, Len(PileDesignation) - pos2)
             Else
                 WeightPerFoot = 0
                 Exit Sub
@@ -1542,7 +1509,6 @@ Public Class MainWindow
             ' Any status other than success, such as the 10 blows/in warning, is printed under the
             ' table.
             If InStr(Me.txtMessage.Text.ToLower, "calculation succeeded") = 0 Then
-                par = New Paragraph
                 Dim DocMessageNote As New Italic
                 par = New Paragraph
 
@@ -1564,7 +1530,6 @@ Public Class MainWindow
         End If
 
         Dim UsageNote As String = "Note:  Telmevan foundation Solutions diclaims all liability from use of this software.  The software is provided ""as-is"".  It is the responsibility of the user to ensure that the input and output are appropriate and correct for the intended use.  In no event shall Telmevan Foundation Solutions be liable for any direct, indirect, incidental, special, examplary, or consequential damages resulting from the use of this software."
-        par = New Paragraph
         Dim DocMesageUsageNote As Italic = New Italic
         par = New Paragraph
         DocMesageUsageNote.Inlines.Add(UsageNote)
@@ -1820,7 +1785,6 @@ Public Class MainWindow
         If txtCapacity.Text <> "" And IsNumeric(txtCapacity.Text) Then
             txtCapacity.Text = Format(ConvertInputs(txtCapacity.Text, "ton-kN", CalcMetric), "###############0")
         End If
-        txtBlows.Text = txtBlows.Text ' this is the only change in format for textbox
         txtInches.Text = ConvertInputs(txtInches.Text, "in-mm", CalcMetric)
 
         'Finally we recalculate the answers with the new values
@@ -1949,7 +1913,7 @@ Public Class MainWindow
                 If CanCalc = True Then
                     Dim PotentialPerRamWeight As Single
                     'convert BPM to potential per lbs
-                    PotentialPerRamWeight = 14490.000000000002 / (BPM ^ 2) - 0.3
+                    PotentialPerRamWeight = 14490 / (BPM ^ 2) - 0.3
                     ' Potential = W × (14490 / BPM² − 0.3), the inverse of the BPM formula. For
                     ' example, 2000 lb at 40 bpm gives 2000 × 8.756 = 17513 ft·lb.
                     Potential = Math.Round(RamWeight * PotentialPerRamWeight, 0)
