@@ -50,12 +50,12 @@ Public Class MainWindow
     ''' </summary>
     Sub FillinHammerData(ByVal HammerModel As String)
         If m_Loaded = False Then Exit Sub
-        Dim CalcMetric As Boolean = True
+        Dim CalcImperial As Boolean = True
 
         If optMetric.IsChecked Then
-            CalcMetric = False
+            CalcImperial = False
         Else
-            CalcMetric = True
+            CalcImperial = True
         End If
 
         ' Rebuilds the BPM list before the Select writes MaxBPM.Text, so the text set below is not
@@ -169,12 +169,12 @@ Public Class MainWindow
 
         ' Imperial stops here. Metric converts the pound and ft·lb figures just written into kg
         ' and Joules.
-        If CalcMetric = True Then Exit Sub
+        If CalcImperial = True Then Exit Sub
 
         'Ram and Anvil mass
-        RamMass.Text = Format(ConvertInputs(RamMass.Text, "lb-kg", CalcMetric), "###############0.0")
-        txtAnvilMass.Text = Format(ConvertInputs(txtAnvilMass.Text, "lb-kg", CalcMetric), "###############0.0")
-        MaxPotential.Text = Format(ConvertInputs(MaxPotential.Text, "ft.lb-Joules", CalcMetric), "###############0")
+        RamMass.Text = Format(ConvertInputs(RamMass.Text, "lb-kg", CalcImperial), "###############0.0")
+        txtAnvilMass.Text = Format(ConvertInputs(txtAnvilMass.Text, "lb-kg", CalcImperial), "###############0.0")
+        MaxPotential.Text = Format(ConvertInputs(MaxPotential.Text, "ft.lb-Joules", CalcImperial), "###############0")
 
     End Sub
     ''' <summary>
@@ -542,14 +542,12 @@ Public Class MainWindow
         ' the warning.
         Dim AlreadyWarned As Boolean = False
         m_Efficiency = 0
-        Dim CalcMetric As Boolean = True
+        Dim CalcImperial As Boolean = True
 
-        ' Throughout this class, a local CalcMetric is True when the imperial option is selected,
-        ' except in CalculateHPileWeight and CalculateOtherPileWeight.
         If optMetric.IsChecked Then
-            CalcMetric = False
+            CalcImperial = False
         Else
-            CalcMetric = True
+            CalcImperial = True
         End If
         TheGrid.Clear()
         Dim Length As Single = 0    'inches
@@ -565,7 +563,7 @@ Public Class MainWindow
             ' Length is kept in inches, from feet × 12. In metric mode the metres are first
             ' converted to feet.
             Length = CSng(txtPileLength.Text) * 12
-            If CalcMetric = False Then
+            If CalcImperial = False Then
                 'convert feet to meters
                 Length = ConvertInputs(Length / 12, "ft-m") * 12
             End If
@@ -603,7 +601,7 @@ Public Class MainWindow
         BlowWeight = 0
         If IsNumeric(RamMass.Text) Then
             BlowWeight = RamMass.Text
-            If CalcMetric = False Then BlowWeight = ConvertInputs(BlowWeight, "lb-kg")
+            If CalcImperial = False Then BlowWeight = ConvertInputs(BlowWeight, "lb-kg")
         Else
             CanCalc = False
         End If
@@ -612,7 +610,7 @@ Public Class MainWindow
         If IsNumeric(txtAnvilMass.Text) Then
             ' PileWeight holds the anvil mass. The pile's own weight comes from m_PileWeight.
             PileWeight = txtAnvilMass.Text
-            If CalcMetric = False Then PileWeight = ConvertInputs(PileWeight, "lb-kg")
+            If CalcImperial = False Then PileWeight = ConvertInputs(PileWeight, "lb-kg")
         Else
             CanCalc = False
         End If
@@ -624,7 +622,7 @@ Public Class MainWindow
         Else
             If IsNumeric(txtRebound.Text) Then
                 Rebound = txtRebound.Text
-                If CalcMetric = False Then Rebound = ConvertInputs(Rebound, "in-mm")
+                If CalcImperial = False Then Rebound = ConvertInputs(Rebound, "in-mm")
             Else
                 CanCalc = False
             End If
@@ -656,7 +654,7 @@ Public Class MainWindow
             Potential = 0
             If IsNumeric(MaxPotential.Text) Then
                 Potential = Me.MaxPotential.Text
-                If CalcMetric = False Then Potential = ConvertInputs(Potential, "ft.lb-Joules")
+                If CalcImperial = False Then Potential = ConvertInputs(Potential, "ft.lb-Joules")
             Else
                 CanCalc = False
             End If
@@ -705,14 +703,14 @@ Public Class MainWindow
             If CanCalc = True Then
                 TheGrid.Clear()
                 If optCalcWorkingLoad.IsChecked = True OrElse optCalcUltimateLoad.IsChecked = True Then
-                    If CalcMetric = False Then
-                        Load = ConvertInputs(Load, "ton-kN", Not CalcMetric)
+                    If CalcImperial = False Then
+                        Load = ConvertInputs(Load, "ton-kN", Not CalcImperial)
                     End If
-                    If CalcMetric = False Then
-                        MaxLoad = ConvertInputs(MaxLoad, "ton-kN", Not CalcMetric)
+                    If CalcImperial = False Then
+                        MaxLoad = ConvertInputs(MaxLoad, "ton-kN", Not CalcImperial)
                     End If
-                    If CalcMetric = False Then
-                        Mult_Load = ConvertInputs(Mult_Load, "ton-kN", Not CalcMetric)
+                    If CalcImperial = False Then
+                        Mult_Load = ConvertInputs(Mult_Load, "ton-kN", Not CalcImperial)
                     End If
 
 
@@ -765,10 +763,9 @@ Public Class MainWindow
                         End If
 
                         Dim Answer As New clsGridData
-                        ' CalcMetric is True when the imperial option is selected, so this branch
-                        ' shows results in inches and tons unconverted. The Else branch converts
-                        ' loads, rebound and set back to kN and mm with Reverse set to False.
-                        If CalcMetric = True Then
+                        ' Imperial results are shown in inches and tons unconverted. The Else branch
+                        ' converts loads, rebound and set back to kN and mm with Reverse set to False.
+                        If CalcImperial = True Then
                             'All hiley calculations need to be done in m mesaures.  all textbox values need to be handles appropriately
                             If optCalcUltimateLoad.IsChecked = True Then
                                 Answer.Load_Safe = Format(UltimateLoad / 3 / 2000, "#############0.0")
@@ -795,12 +792,12 @@ Public Class MainWindow
                             'the loads needed to all be kept in ton until changed to display
                             'also the BPM is linked to ton to make sure the numbers were reverting the same (instead to each other)
                             If optCalcUltimateLoad.IsChecked = True Then
-                                Answer.Load_Safe = Format(ConvertInputs(UltimateLoad / 3 / 2000, "ton-kN", CalcMetric), "#############0.0")
+                                Answer.Load_Safe = Format(ConvertInputs(UltimateLoad / 3 / 2000, "ton-kN", CalcImperial), "#############0.0")
                             Else
-                                Answer.Load_Safe = Format(ConvertInputs(WorkingLoad, "ton-kN", CalcMetric), "#############0.0")
+                                Answer.Load_Safe = Format(ConvertInputs(WorkingLoad, "ton-kN", CalcImperial), "#############0.0")
                             End If
-                            Answer.Load_Ultimate = Format(ConvertInputs(UltimateLoad / 2000, "ton-kN", CalcMetric), "#############0.0")
-                            Answer.Rebound = Format(ConvertInputs(Rebound, "in-mm", CalcMetric), "############0.0")
+                            Answer.Load_Ultimate = Format(ConvertInputs(UltimateLoad / 2000, "ton-kN", CalcImperial), "#############0.0")
+                            Answer.Rebound = Format(ConvertInputs(Rebound, "in-mm", CalcImperial), "############0.0")
                             If Math.Round(1 / Multi_Penetration, 1) >= 20 Then
                                 Answer.BPM = "Refusal"
                                 Answer.Penetration = "Refusal"
@@ -808,7 +805,7 @@ Public Class MainWindow
                                 Answer.BPM = "Not Possible"
                                 Answer.Penetration = "Not Possible"
                             Else
-                                Answer.Penetration = Format(ConvertInputs(Multi_Penetration, "in-mm", CalcMetric), "#############0.0")
+                                Answer.Penetration = Format(ConvertInputs(Multi_Penetration, "in-mm", CalcImperial), "#############0.0")
                                 Answer.BPM = Format(1 / Multi_Penetration, "#############0.0")
                             End If
                         End If
@@ -904,7 +901,7 @@ Public Class MainWindow
                         End If
 
                         Dim Answer As New clsGridData
-                        If CalcMetric = True Then
+                        If CalcImperial = True Then
                             Answer.Load_Safe = Format(PU2 / 3 / 2000, "#############0.0")
                             Answer.Load_Ultimate = Format(PU2 / 2000, "#############0.0")
                             Answer.Rebound = Format(Rebound, "########0.00")
@@ -922,9 +919,9 @@ Public Class MainWindow
                         Else
                             'the loads needed to all be kept in ton until changed to display
                             'also the BPM is linked to ton to make sure the numbers were reverting the same (instead to each other)
-                            Answer.Load_Safe = Format(ConvertInputs(PU2 / 3 / 2000, "ton-kN", CalcMetric), "#############0.0")
-                            Answer.Load_Ultimate = Format(ConvertInputs(PU2 / 2000, "ton-kN", CalcMetric), "#############0.0")
-                            Answer.Rebound = Format(ConvertInputs(Rebound, "in-mm", CalcMetric), "############0.0")
+                            Answer.Load_Safe = Format(ConvertInputs(PU2 / 3 / 2000, "ton-kN", CalcImperial), "#############0.0")
+                            Answer.Load_Ultimate = Format(ConvertInputs(PU2 / 2000, "ton-kN", CalcImperial), "#############0.0")
+                            Answer.Rebound = Format(ConvertInputs(Rebound, "in-mm", CalcImperial), "############0.0")
                             If Math.Round(1 / Multi_Penetration, 1) >= 20 Then
                                 Answer.BPM = "Refusal"
                                 Answer.Penetration = "Refusal"
@@ -933,7 +930,7 @@ Public Class MainWindow
                                 Answer.Penetration = "Not Possible"
                             Else
                                 Answer.BPM = Format(1 / RQD, "#############0.0")
-                                Answer.Penetration = Format(ConvertInputs(Multi_Penetration, "in-mm", CalcMetric), "#############0.0")
+                                Answer.Penetration = Format(ConvertInputs(Multi_Penetration, "in-mm", CalcImperial), "#############0.0")
                             End If
                         End If
                         TheGrid.Add(Answer)
@@ -946,7 +943,7 @@ Public Class MainWindow
                 Me.grdResults.ItemsSource = TheGrid
                 ' The column order set here is BPM, penetration, rebound, ultimate load and safe
                 ' load. The print grid fills its cells in this same order.
-                If CalcMetric = True Then
+                If CalcImperial = True Then
                     grdResults.Columns(0).Header = "Blows/in."
                     grdResults.Columns(1).Header = "Penetration," & vbCrLf & "in/blow"
                     grdResults.Columns(2).Header = "Rebound, in"
@@ -960,7 +957,7 @@ Public Class MainWindow
                     grdResults.Columns(4).Header = "Safe Load, kN"
                 End If
                 If AlreadyWarned = True Then
-                    Me.txtMessage.Text = "Warning:  The blows per inch has exceeded 10 blows/" & IIf(CalcMetric = True, "inch", "25 mm") & ".  Greater than 10 blows/" & IIf(CalcMetric = True, "inch", "25 mm") & " is not recommended by the manufacturer for continuous use but can be used for short periods."
+                    Me.txtMessage.Text = "Warning:  The blows per inch has exceeded 10 blows/" & IIf(CalcImperial = True, "inch", "25 mm") & ".  Greater than 10 blows/" & IIf(CalcImperial = True, "inch", "25 mm") & " is not recommended by the manufacturer for continuous use but can be used for short periods."
                 Else
                     Me.txtMessage.Text = "Calculation Succeeded."
                 End If
@@ -988,21 +985,20 @@ Public Class MainWindow
     ''' in directly and stored in in².
     ''' </summary>
     Sub CalculateHPileWeight()
-        ' Unlike the other methods, CalcMetric here is True when imperial is selected.
-        Dim CalcMetric As Boolean = optImperial.IsChecked
+        Dim CalcImperial As Boolean = optImperial.IsChecked
         Dim LengthFeet As Single = 0
         Dim PileSize As Single = 0
         Dim WeightPerFoot As Single = 0
         Dim Designation As String = ""
         If IsNumeric(txtPileLength.Text) Then
             LengthFeet = txtPileLength.Text
-            If CalcMetric = False Then
+            If CalcImperial = False Then
                 LengthFeet = ConvertInputs(LengthFeet, "ft-m")
             End If
             If Not txtHPile.Text = "" Then
                 Designation = txtHPile.Text
                 ParseHPile(Designation, PileSize, WeightPerFoot)
-                If CalcMetric = False Then
+                If CalcImperial = False Then
                     WeightPerFoot = ConvertInputs(WeightPerFoot, "lb/ft-kg/m")
                     txtHPileWeight.Text = Format(ConvertInputs(WeightPerFoot * LengthFeet, "lb-kg", False), "###################0.0")
                 Else
@@ -1020,9 +1016,9 @@ Public Class MainWindow
         ' m_PileArea is taken from the typed area even when the length or designation is
         ' incomplete.
         If IsNumeric(txtPileArea_H.Text) Then
-            If CalcMetric = False Then
+            If CalcImperial = False Then
                 m_PileArea = txtPileArea_H.Text
-                If CalcMetric = False Then
+                If CalcImperial = False Then
                     m_PileArea = ConvertInputs(m_PileArea, "in²-mm²")
                 End If
             Else
@@ -1586,24 +1582,23 @@ Public Class MainWindow
     End Sub
 
     ''' <summary>
-    ''' Swaps unit suffixes in labels and converts every box in place. CalcMetric is True when
-    ''' switching to imperial and is passed as Reverse, so True takes values from metric back to
-    ''' imperial.
+    ''' Swaps unit suffixes in labels and converts every box in place. CalcImperial is passed as
+    ''' Reverse, so switching to imperial takes values from metric back to imperial.
     ''' </summary>
     Public Sub DoChangeUnits()
         If optMetric Is Nothing Then Exit Sub
-        Dim CalcMetric As Boolean
+        Dim CalcImperial As Boolean
         ' Exits during loading, so the defaults are not converted when imperial is first checked.
         If m_Loaded = False Then Exit Sub
-        CalcMetric = True
+        CalcImperial = True
         If optMetric.IsChecked Then
-            CalcMetric = False
+            CalcImperial = False
         Else
-            CalcMetric = True
+            CalcImperial = True
         End If
         '*** USE THIS code to convert ALL lables that need converting ****'
         '*** Fail Safe in case of addition user entry box for impending patches for revisions ***'
-        If CalcMetric = True Then
+        If CalcImperial = True Then
             ' Labels are changed by text replacement, so each label must contain the exact unit
             ' substring for the swap to happen.
             lblPileLength.Content = Replace(lblPileLength.Content, ", m", ", ft")
@@ -1685,52 +1680,52 @@ Public Class MainWindow
 
         ' Under On Error Resume Next, any conversion that throws is skipped and the next line
         ' still runs.
-        RamMass.Text = Format(ConvertInputs(RamMass.Text, "lb-kg", CalcMetric), "###############0.0")
-        txtAnvilMass.Text = Format(ConvertInputs(txtAnvilMass.Text, "lb-kg", CalcMetric), "###############0.0")
-        MaxPotential.Text = Format(ConvertInputs(MaxPotential.Text, "ft.lb-Joules", CalcMetric), "###############0")
-        If CalcMetric = True Then
-            m_PileArea = Format(ConvertInputs(m_PileArea, "in²-mm²", CalcMetric), "###############0.000")
+        RamMass.Text = Format(ConvertInputs(RamMass.Text, "lb-kg", CalcImperial), "###############0.0")
+        txtAnvilMass.Text = Format(ConvertInputs(txtAnvilMass.Text, "lb-kg", CalcImperial), "###############0.0")
+        MaxPotential.Text = Format(ConvertInputs(MaxPotential.Text, "ft.lb-Joules", CalcImperial), "###############0")
+        If CalcImperial = True Then
+            m_PileArea = Format(ConvertInputs(m_PileArea, "in²-mm²", CalcImperial), "###############0.000")
             ' This reads as Not (IsNumeric(...) = False), so only numeric boxes are converted.
             If Not IsNumeric(txtPileArea_H.Text) = False Then
-                txtPileArea_H.Text = Format(ConvertInputs(txtPileArea_H.Text, "in²-mm²", CalcMetric), "###############0.000")
+                txtPileArea_H.Text = Format(ConvertInputs(txtPileArea_H.Text, "in²-mm²", CalcImperial), "###############0.000")
             End If
             If Not IsNumeric(txtPileArea_O.Text) = False Then
-                txtPileArea_O.Text = Format(ConvertInputs(txtPileArea_O.Text, "in²-mm²", CalcMetric), "###############0.000")
+                txtPileArea_O.Text = Format(ConvertInputs(txtPileArea_O.Text, "in²-mm²", CalcImperial), "###############0.000")
             End If
         Else
-            m_PileArea = Format(ConvertInputs(m_PileArea, "in²-mm²", CalcMetric), "###############0")
+            m_PileArea = Format(ConvertInputs(m_PileArea, "in²-mm²", CalcImperial), "###############0")
             If Not IsNumeric(txtPileArea_H.Text) = False Then
-                txtPileArea_H.Text = Format(ConvertInputs(txtPileArea_H.Text, "in²-mm²", CalcMetric), "###############0")
+                txtPileArea_H.Text = Format(ConvertInputs(txtPileArea_H.Text, "in²-mm²", CalcImperial), "###############0")
             End If
             If Not IsNumeric(txtPileArea_O.Text) = False Then
-                txtPileArea_O.Text = Format(ConvertInputs(txtPileArea_O.Text, "in²-mm²", CalcMetric), "###############0")
+                txtPileArea_O.Text = Format(ConvertInputs(txtPileArea_O.Text, "in²-mm²", CalcImperial), "###############0")
             End If
         End If
 
         If Not txtPileLength.Text = "" Then
-            txtPileLength.Text = Format(ConvertInputs(txtPileLength.Text, "ft-m", CalcMetric), "###############0.0")
+            txtPileLength.Text = Format(ConvertInputs(txtPileLength.Text, "ft-m", CalcImperial), "###############0.0")
         End If
         If Not txtRebound.Text = "" Then
-            txtRebound.Text = Format(ConvertInputs(txtRebound.Text, "in-mm", CalcMetric), "###############0.0")
+            txtRebound.Text = Format(ConvertInputs(txtRebound.Text, "in-mm", CalcImperial), "###############0.0")
         End If
         ' In pile-set mode these boxes hold blow counts, so they are not converted as loads.
         If optCalcPileSet.IsChecked = False Then
             If IsNumeric(txtWorkingLoad_Min.Text) And Not txtWorkingLoad_Min.Text = "" Then
                 If IsNumeric(txtWorkingLoad_Min.Text) Then
-                    txtWorkingLoad_Min.Text = Format(ConvertInputs(txtWorkingLoad_Min.Text, "ton-kN", CalcMetric), "##################0.0")
+                    txtWorkingLoad_Min.Text = Format(ConvertInputs(txtWorkingLoad_Min.Text, "ton-kN", CalcImperial), "##################0.0")
                 End If
             Else
                 txtWorkingLoad_Min.Text = ""
             End If
             If IsNumeric(txtWorkingLoad_Max.Text) And Not txtWorkingLoad_Max.Text = "" Then
                 If IsNumeric(txtWorkingLoad_Max.Text) Then
-                    txtWorkingLoad_Max.Text = Format(ConvertInputs(txtWorkingLoad_Max.Text, "ton-kN", CalcMetric), "##################0.0")
+                    txtWorkingLoad_Max.Text = Format(ConvertInputs(txtWorkingLoad_Max.Text, "ton-kN", CalcImperial), "##################0.0")
                 End If
             Else
                 txtWorkingLoad_Max.Text = ""
             End If
             If IsNumeric(txtIncrement.Text) And Not txtIncrement.Text = "" Then
-                txtIncrement.Text = Format(ConvertInputs(txtIncrement.Text, "ton-kN", CalcMetric), "##################0.0")
+                txtIncrement.Text = Format(ConvertInputs(txtIncrement.Text, "ton-kN", CalcImperial), "##################0.0")
             Else
                 txtIncrement.Text = ""
             End If
@@ -1748,44 +1743,44 @@ Public Class MainWindow
         End If
         If txtSteelOD.Text <> "" And IsNumeric(txtSteelOD.Text) Then
             If IsNumeric(txtSteelOD.Text) Then
-                txtSteelOD.Text = Format(ConvertInputs(txtSteelOD.Text, "in-mm", CalcMetric), "##############0.0")
+                txtSteelOD.Text = Format(ConvertInputs(txtSteelOD.Text, "in-mm", CalcImperial), "##############0.0")
             End If
         Else
             txtSteelOD.Text = ""
         End If
         If txtSteelThk.Text <> "" And IsNumeric(txtSteelThk.Text) Then
             If IsNumeric(txtSteelThk.Text) Then
-                txtSteelThk.Text = Format(ConvertInputs(txtSteelThk.Text, "in-mm", CalcMetric), "##############0.0")
+                txtSteelThk.Text = Format(ConvertInputs(txtSteelThk.Text, "in-mm", CalcImperial), "##############0.0")
             End If
         End If
-        txtSteelPileWeight.Text = ConvertInputs(m_PileWeight, "lb-kg", CalcMetric)
+        txtSteelPileWeight.Text = ConvertInputs(m_PileWeight, "lb-kg", CalcImperial)
         If txtSteelThk.Text <> "" And IsNumeric(txtSteelThk.Text) Then
-            txtHPileWeight.Text = Format(ConvertInputs(m_PileWeight, "lb-kg", CalcMetric), "##############0.0")
+            txtHPileWeight.Text = Format(ConvertInputs(m_PileWeight, "lb-kg", CalcImperial), "##############0.0")
         Else
             txtHPileWeight.Text = ""
         End If
         If txtConcreteOD.Text <> "" And IsNumeric(txtConcreteOD.Text) Then
-            txtConcreteOD.Text = Format(ConvertInputs(txtConcreteOD.Text, "in-mm", CalcMetric), "#################0.0")
+            txtConcreteOD.Text = Format(ConvertInputs(txtConcreteOD.Text, "in-mm", CalcImperial), "#################0.0")
         Else
             txtConcreteOD.Text = ""
         End If
         If txtConcreteWeight.Text <> "" And IsNumeric(txtConcreteWeight.Text) Then
-            txtConcreteWeight.Text = Format(ConvertInputs(txtConcreteWeight.Text, "lb/ft³-kg/m³", CalcMetric), "#################0.0")
+            txtConcreteWeight.Text = Format(ConvertInputs(txtConcreteWeight.Text, "lb/ft³-kg/m³", CalcImperial), "#################0.0")
         Else
             txtConcreteWeight.Text = ""
         End If
-        txtConcretePileWeight.Text = Format(ConvertInputs(txtConcretePileWeight.Text, "lb-kg", CalcMetric), "###############0.0")
-        txtPileWeight_O.Text = ConvertInputs(txtPileWeight_O.Text, "lb-kg", CalcMetric)
+        txtConcretePileWeight.Text = Format(ConvertInputs(txtConcretePileWeight.Text, "lb-kg", CalcImperial), "###############0.0")
+        txtPileWeight_O.Text = ConvertInputs(txtPileWeight_O.Text, "lb-kg", CalcImperial)
 
         If txtEnergy.Text <> "" And IsNumeric(txtEnergy.Text) Then
-            txtEnergy.Text = Format(ConvertInputs(txtEnergy.Text, "ft.lb-Joules", CalcMetric), "###############0")
+            txtEnergy.Text = Format(ConvertInputs(txtEnergy.Text, "ft.lb-Joules", CalcImperial), "###############0")
         Else
             txtEnergy.Text = ""
         End If
         If txtCapacity.Text <> "" And IsNumeric(txtCapacity.Text) Then
-            txtCapacity.Text = Format(ConvertInputs(txtCapacity.Text, "ton-kN", CalcMetric), "###############0")
+            txtCapacity.Text = Format(ConvertInputs(txtCapacity.Text, "ton-kN", CalcImperial), "###############0")
         End If
-        txtInches.Text = ConvertInputs(txtInches.Text, "in-mm", CalcMetric)
+        txtInches.Text = ConvertInputs(txtInches.Text, "in-mm", CalcImperial)
 
         'Finally we recalculate the answers with the new values
         'This should keep the grid and all other items consistant
@@ -1864,17 +1859,17 @@ Public Class MainWindow
 
         If m_Loaded = False Then Exit Sub
 
-        Dim CalcMetric As Boolean = True
+        Dim CalcImperial As Boolean = True
         If optMetric.IsChecked Then
-            CalcMetric = False
+            CalcImperial = False
         Else
-            CalcMetric = True
+            CalcImperial = True
         End If
         Dim CanCalc As Boolean = True
         Dim RamWeight As Single = 0
         If IsNumeric(RamMass.Text) Then
             RamWeight = RamMass.Text
-            If CalcMetric = False Then RamWeight = ConvertInputs(RamWeight, "lb-kg")
+            If CalcImperial = False Then RamWeight = ConvertInputs(RamWeight, "lb-kg")
         Else
             CanCalc = False
         End If
@@ -1884,7 +1879,7 @@ Public Class MainWindow
                 Dim BPM As Single
                 If IsNumeric(Me.MaxPotential.Text) Then
                     Potential = Me.MaxPotential.Text
-                    If CalcMetric = False Then Potential = ConvertInputs(Potential, "ft.lb-Joules")
+                    If CalcImperial = False Then Potential = ConvertInputs(Potential, "ft.lb-Joules")
                 Else
                     CanCalc = False
                 End If
@@ -1918,9 +1913,8 @@ Public Class MainWindow
                     ' example, 2000 lb at 40 bpm gives 2000 × 8.756 = 17513 ft·lb.
                     Potential = Math.Round(RamWeight * PotentialPerRamWeight, 0)
                     m_Loaded = False
-                    ' CalcMetric True means imperial here, so the ft·lb value is written directly.
-                    ' Otherwise it is converted to Joules.
-                    If CalcMetric = True Then
+                    ' Imperial takes the ft·lb value directly. Metric converts it to Joules.
+                    If CalcImperial = True Then
                         Me.MaxPotential.Text = Potential
                     Else
                         Me.MaxPotential.Text = Format(ConvertInputs(Potential, "ft.lb-Joules", False), "##################0")
