@@ -160,11 +160,11 @@ Public Class MainWindow
         Dim factor As Single = 0
         factor = 8.75625
 
-        Dim Mass As Single = 0
+        Dim Potential As Single = 0
         ' The table's potential is replaced by ram mass × this fixed factor, 14490 / 40² − 0.3, and
         ' MaxBPM is then set to 40. For example, a ram of 2000 lb gives 17513 ft·lb.
-        Mass = factor * CSng(RamMass.Text)
-        MaxPotential.Text = Format(Mass, "###################0")
+        Potential = factor * CSng(RamMass.Text)
+        MaxPotential.Text = Format(Potential, "###################0")
         MaxBPM.Text = 40
 
         ' Imperial stops here. Metric converts the pound and ft·lb figures just written into kg
@@ -395,7 +395,7 @@ Public Class MainWindow
         If m_Loaded = False Then Exit Sub
         Dim CalcMetric As Boolean = optMetric.IsChecked
         Dim OD As Single = 0
-        Dim LengthFeet As Single = 0
+        Dim LengthInches As Single = 0
         Dim Thickness As Single = 0
         Dim CanCalc As Boolean = True
         If IsNumeric(txtSteelOD.Text) Then
@@ -412,11 +412,11 @@ Public Class MainWindow
         End If
         If IsNumeric(txtPileLength.Text) Then
             If CalcMetric = True Then
-                LengthFeet = txtPileLength.Text
-                LengthFeet = ConvertInputs(LengthFeet, "in-m")
+                LengthInches = txtPileLength.Text
+                LengthInches = ConvertInputs(LengthInches, "in-m")
             Else
                 ' Feet to inches, so that the volume below is in cubic inches.
-                LengthFeet = txtPileLength.Text * 12
+                LengthInches = txtPileLength.Text * 12
             End If
         Else
             CanCalc = False
@@ -433,7 +433,7 @@ Public Class MainWindow
             ' m_PileArea is always kept in in² for the auto rebound formula, whatever units are
             ' shown.
             m_PileArea = Area
-            Volume = Area * LengthFeet
+            Volume = Area * LengthInches
             'for the out put to be in lb, convert Length and width to ft, then multiply the cubic feet by 490lb/ft³
             Weight = (Volume * 490) / 1728
             If CalcMetric = False Then
@@ -453,7 +453,7 @@ Public Class MainWindow
         If m_Loaded = False Then Exit Sub
         Dim CalcMetric As Boolean = optMetric.IsChecked
         Dim OD As Single = 0
-        Dim LengthFeet As Single = 0
+        Dim LengthInches As Single = 0
         Dim ConcreteWeight As Single = 0
         Dim CanCalc As Boolean = True
         If IsNumeric(txtConcreteOD.Text) Then
@@ -470,12 +470,12 @@ Public Class MainWindow
         End If
         If IsNumeric(txtPileLength.Text) Then
             If CalcMetric = True Then
-                'Convert inches to meters
-                LengthFeet = txtPileLength.Text
-                If CalcMetric = True Then LengthFeet = ConvertInputs(LengthFeet, "in-m")
+                'Convert metres to inches
+                LengthInches = txtPileLength.Text
+                If CalcMetric = True Then LengthInches = ConvertInputs(LengthInches, "in-m")
             Else
                 'Convert feet to inches
-                LengthFeet = txtPileLength.Text * 12
+                LengthInches = txtPileLength.Text * 12
             End If
         Else
             CanCalc = False
@@ -490,7 +490,7 @@ Public Class MainWindow
             ' ft³, and 4712 lb at 150 pcf.
             Area = (OD ^ 2 * Math.PI) / 4
             m_PileArea = Area
-            Volume = Area * LengthFeet
+            Volume = Area * LengthInches
             '12in x 12in x 12 in = 1728in³ for a cubic foot
             Weight = (Volume / 1728) * ConcreteWeight
             If CalcMetric = False Then
@@ -552,7 +552,7 @@ Public Class MainWindow
         TheGrid.Clear()
         Dim Length As Single = 0    'inches
         Dim BlowWeight As Single = 0    'lbs (w1)
-        Dim PileWeight As Single = 0    'lbs
+        Dim AnvilWeight As Single = 0    'lbs
         Dim CoeffR As Single = 0    'Coeff of restitution (e)
         Dim Rebound As Single = 0   'inches (h2)
         Dim HammerBPM As Single = 0    'bpm hammer manufacturer's
@@ -606,11 +606,11 @@ Public Class MainWindow
             CanCalc = False
         End If
         'anvil weight
-        PileWeight = 0
+        AnvilWeight = 0
         If IsNumeric(txtAnvilMass.Text) Then
-            ' PileWeight holds the anvil mass. The pile's own weight comes from m_PileWeight.
-            PileWeight = txtAnvilMass.Text
-            If CalcImperial = False Then PileWeight = ConvertInputs(PileWeight, "lb-kg")
+            ' The pile's own weight comes from m_PileWeight.
+            AnvilWeight = txtAnvilMass.Text
+            If CalcImperial = False Then AnvilWeight = ConvertInputs(AnvilWeight, "lb-kg")
         Else
             CanCalc = False
         End If
@@ -647,7 +647,7 @@ Public Class MainWindow
             ' pile plus anvil weight and e is the coefficient of restitution. For example, W 2000
             ' lb, P 2000 lb and e 0.5 give (2000 + 500) / 4000 = 0.625. For e between 0 and 1 the
             ' result lies between W/(W+P) and 1.
-            Efficiency = (((BlowWeight + ((m_PileWeight + PileWeight) * CoeffR ^ 2)) / (BlowWeight + (m_PileWeight + PileWeight))))
+            Efficiency = (((BlowWeight + ((m_PileWeight + AnvilWeight) * CoeffR ^ 2)) / (BlowWeight + (m_PileWeight + AnvilWeight))))
             m_Efficiency = Efficiency
             Dim Potential As Single  'w1·h1
             'Max Potential
@@ -658,23 +658,23 @@ Public Class MainWindow
             Else
                 CanCalc = False
             End If
-            'Multiple plugs variables
-            Dim Multi_Penetration As Single = 0
+            'Set per blow, in inches
+            Dim Penetration As Single = 0
             'form variables
-            Dim Mult_Load As Single = 1
+            Dim LoadIncrement As Single = 1
             Dim Load As Single = 0
             Dim MaxLoad As Single = 0
-            'get multi-plug values from from
+            'get the range values from the form
             If IsNumeric(txtWorkingLoad_Min.Text) Then
                 Load = txtWorkingLoad_Min.Text
             Else
                 CanCalc = False
             End If
             If IsNumeric(txtIncrement.Text) Then
-                Mult_Load = txtIncrement.Text
+                LoadIncrement = txtIncrement.Text
                 ' A zero or negative increment would leave the For loop unable to reach its end,
                 ' so it is rejected.
-                If Mult_Load <= 0 Then CanCalc = False
+                If LoadIncrement <= 0 Then CanCalc = False
             Else
                 CanCalc = False
             End If
@@ -694,11 +694,11 @@ Public Class MainWindow
             End If
             'Now Need to do calculations
             Dim WorkingLoad As Single = 0
-            Dim ToggleMinMax As Single
+            Dim ReboundLoad As Single
             ' When max is below min the step is made negative so the loop counts down. In the
             ' pile-set branch it is swapped back to ascending.
             If MaxLoad < Load Then
-                Mult_Load = -System.Math.Abs(Mult_Load)
+                LoadIncrement = -System.Math.Abs(LoadIncrement)
             End If
             If CanCalc = True Then
                 TheGrid.Clear()
@@ -710,23 +710,23 @@ Public Class MainWindow
                         MaxLoad = ConvertInputs(MaxLoad, "ton-kN", Not CalcImperial)
                     End If
                     If CalcImperial = False Then
-                        Mult_Load = ConvertInputs(Mult_Load, "ton-kN", Not CalcImperial)
+                        LoadIncrement = ConvertInputs(LoadIncrement, "ton-kN", Not CalcImperial)
                     End If
 
 
                     'limit to 200 values
-                    If Math.Abs(Load - MaxLoad) / Math.Abs(Mult_Load) > 200 Then
+                    If Math.Abs(Load - MaxLoad) / Math.Abs(LoadIncrement) > 200 Then
                         ' Widens the step so one run yields about 200 rows at most, keeping its
                         ' direction. For example, 1 to 500 with an increment of 1 gives 499 > 200,
                         ' so the step becomes 2.495.
-                        Mult_Load = (MaxLoad - Load) / 200
+                        LoadIncrement = (MaxLoad - Load) / 200
                     End If
 
-                    ToggleMinMax = 0
+                    ReboundLoad = 0
                     ' The end value is half a step past MaxLoad, so single-precision accumulation
                     ' cannot drop the last row. For example, 1 to 20 step 1 runs to 20.5, so 20 is
                     ' still included even if the sum reaches 19.99999.
-                    For WorkingLoad = Load To MaxLoad + (Mult_Load / 2) Step Mult_Load
+                    For WorkingLoad = Load To MaxLoad + (LoadIncrement / 2) Step LoadIncrement
                         Dim UltimateLoad As Single = 0
 
                         ' UltimateLoad is always in pounds: an entered ultimate load in tons ×
@@ -734,17 +734,17 @@ Public Class MainWindow
                         ' always the ultimate load divided by 3.
                         If optCalcUltimateLoad.IsChecked = True Then
                             UltimateLoad = WorkingLoad * 2000
-                            ToggleMinMax = UltimateLoad
+                            ReboundLoad = UltimateLoad
                         Else
                             UltimateLoad = 3 * WorkingLoad * 2000
-                            ToggleMinMax = UltimateLoad / 3
+                            ReboundLoad = UltimateLoad / 3
                         End If
                         If UseAutoRebound = True Then
                             ' Elastic rebound in inches is 2·Q·L / (A × 29000000), with Q in lb, L
                             ' in in and A in in². For example, Q 100000 lb, L 480 in and A 18.06
                             ' in² give about 0.18 in. In ultimate mode Q is the ultimate load; in
                             ' working mode Q is the working load.
-                            Rebound = ((2 * ToggleMinMax * Length) / m_PileArea) / 29000000
+                            Rebound = ((2 * ReboundLoad * Length) / m_PileArea) / 29000000
                         End If
                         'divide the potential (w1·h1) by the load, then subtract half the Rebound as the ram only gets half way the the plug
                         Dim EnergyPerLoad As Single = (Potential * Efficiency * HammerEfficiency) / UltimateLoad
@@ -753,10 +753,10 @@ Public Class MainWindow
                         ' 0.0875 ft, minus 0.2 in / 12 / 2 = 0.0083 ft, gives 0.0792 ft, which is
                         ' 0.95 in per blow or about 1.05 blows/in.
                         Dim SetFeet As Single = EnergyPerLoad - (Rebound / 12) / 2
-                        Multi_Penetration = SetFeet * 12
+                        Penetration = SetFeet * 12
 
                         'Now set the values in the screen
-                        If 1 / Multi_Penetration >= 10 And 1 / Multi_Penetration < 20 Then
+                        If 1 / Penetration >= 10 And 1 / Penetration < 20 Then
                             ' Rows between 10 and 20 blows per inch are still shown but raise the
                             ' manufacturer warning below.
                             AlreadyWarned = True
@@ -778,15 +778,15 @@ Public Class MainWindow
                             ' A set of exactly zero gives an infinite count in Single arithmetic,
                             ' which also lands here. A negative set, where the rebound outweighs
                             ' the energy, is reported as Not Possible.
-                            If Math.Round(1 / Multi_Penetration, 1) >= 20 Then
+                            If Math.Round(1 / Penetration, 1) >= 20 Then
                                 Answer.BPM = "Refusal"
                                 Answer.Penetration = "Refusal"
-                            ElseIf 1 / Multi_Penetration < 0 Then
+                            ElseIf 1 / Penetration < 0 Then
                                 Answer.BPM = "Not Possible"
                                 Answer.Penetration = "Not Possible"
                             Else
-                                Answer.BPM = Format(1 / Multi_Penetration, "#############0.0")
-                                Answer.Penetration = Format(Multi_Penetration, "#############0.0")
+                                Answer.BPM = Format(1 / Penetration, "#############0.0")
+                                Answer.Penetration = Format(Penetration, "#############0.0")
                             End If
                         Else
                             'the loads needed to all be kept in ton until changed to display
@@ -798,15 +798,15 @@ Public Class MainWindow
                             End If
                             Answer.Load_Ultimate = Format(ConvertInputs(UltimateLoad / 2000, "ton-kN", CalcImperial), "#############0.0")
                             Answer.Rebound = Format(ConvertInputs(Rebound, "in-mm", CalcImperial), "############0.0")
-                            If Math.Round(1 / Multi_Penetration, 1) >= 20 Then
+                            If Math.Round(1 / Penetration, 1) >= 20 Then
                                 Answer.BPM = "Refusal"
                                 Answer.Penetration = "Refusal"
-                            ElseIf 1 / Multi_Penetration < 0 Then
+                            ElseIf 1 / Penetration < 0 Then
                                 Answer.BPM = "Not Possible"
                                 Answer.Penetration = "Not Possible"
                             Else
-                                Answer.Penetration = Format(ConvertInputs(Multi_Penetration, "in-mm", CalcImperial), "#############0.0")
-                                Answer.BPM = Format(1 / Multi_Penetration, "#############0.0")
+                                Answer.Penetration = Format(ConvertInputs(Penetration, "in-mm", CalcImperial), "#############0.0")
+                                Answer.BPM = Format(1 / Penetration, "#############0.0")
                             End If
                         End If
                         'Add to Grid
@@ -830,7 +830,7 @@ Public Class MainWindow
                         Dim temp As Single = Load
                         Load = MaxLoad
                         MaxLoad = temp
-                        Mult_Load = Math.Abs(Mult_Load)
+                        LoadIncrement = Math.Abs(LoadIncrement)
                     End If
 
                     ' 20 blows is the refusal limit used throughout. A minimum at or above it
@@ -842,7 +842,7 @@ Public Class MainWindow
                         Exit Sub
                     End If
 
-                    For BlowsPerInch = Load To MaxLoad + (Mult_Load / 2) Step Mult_Load
+                    For BlowsPerInch = Load To MaxLoad + (LoadIncrement / 2) Step LoadIncrement
 
                         ' RQD is the set in inches per blow. For example, 4 blows/in gives 0.25
                         ' in.
@@ -893,7 +893,7 @@ Public Class MainWindow
                         ' tons safe.
                         PU2 = (Potential * Efficiency * HammerEfficiency) / HPWD
 
-                        Multi_Penetration = RQD
+                        Penetration = RQD
 
                         'determine if it will be sent to the output
                         If BlowsPerInch >= 10 And BlowsPerInch < 20 Then
@@ -905,16 +905,16 @@ Public Class MainWindow
                             Answer.Load_Safe = Format(PU2 / 3 / 2000, "#############0.0")
                             Answer.Load_Ultimate = Format(PU2 / 2000, "#############0.0")
                             Answer.Rebound = Format(Rebound, "########0.00")
-                            If Math.Round(1 / Multi_Penetration, 1) >= 20 Then
+                            If Math.Round(1 / Penetration, 1) >= 20 Then
                                 Answer.BPM = "Refusal"
                                 Answer.Penetration = "Refusal"
-                            ElseIf 1 / Multi_Penetration < 0 Then
+                            ElseIf 1 / Penetration < 0 Then
                                 Answer.BPM = "Not Possible"
                                 Answer.Penetration = "Not Possible"
                             Else
                                 'here we don't need to worry about converting answers as the inputs were fine.  Just the input data needs conversion if current mode was inch based
                                 Answer.BPM = Format(1 / RQD, "#############0.0")
-                                Answer.Penetration = Format(Multi_Penetration, "#############0.0")
+                                Answer.Penetration = Format(Penetration, "#############0.0")
                             End If
                         Else
                             'the loads needed to all be kept in ton until changed to display
@@ -922,15 +922,15 @@ Public Class MainWindow
                             Answer.Load_Safe = Format(ConvertInputs(PU2 / 3 / 2000, "ton-kN", CalcImperial), "#############0.0")
                             Answer.Load_Ultimate = Format(ConvertInputs(PU2 / 2000, "ton-kN", CalcImperial), "#############0.0")
                             Answer.Rebound = Format(ConvertInputs(Rebound, "in-mm", CalcImperial), "############0.0")
-                            If Math.Round(1 / Multi_Penetration, 1) >= 20 Then
+                            If Math.Round(1 / Penetration, 1) >= 20 Then
                                 Answer.BPM = "Refusal"
                                 Answer.Penetration = "Refusal"
-                            ElseIf 1 / Multi_Penetration < 0 Then
+                            ElseIf 1 / Penetration < 0 Then
                                 Answer.BPM = "Not Possible"
                                 Answer.Penetration = "Not Possible"
                             Else
                                 Answer.BPM = Format(1 / RQD, "#############0.0")
-                                Answer.Penetration = Format(ConvertInputs(Multi_Penetration, "in-mm", CalcImperial), "#############0.0")
+                                Answer.Penetration = Format(ConvertInputs(Penetration, "in-mm", CalcImperial), "#############0.0")
                             End If
                         End If
                         TheGrid.Add(Answer)
@@ -1033,17 +1033,17 @@ Public Class MainWindow
     ''' weight per foot, 53, and the digits before it become the size, 12.
     ''' </summary>
     Private Sub ParseHPile(ByVal PileDesignation As String, ByRef PileSize As Single, ByRef WeightPerFoot As Single)
-        Dim ff As Integer = 0
-        Dim pos2 As Integer = 0
-        Dim TextGV As String = ""
+        Dim CharIndex As Integer = 0
+        Dim XPosition As Integer = 0
+        Dim Character As String = ""
 
         'Get the Chars that are at the end of the designation
         If InStr(PileDesignation.ToLower, "x") <> 0 Then
-            pos2 = InStr(PileDesignation.ToLower, "x")
+            XPosition = InStr(PileDesignation.ToLower, "x")
             ' A trailing x, or text after it that is not a number, gives a weight of 0 and leaves
             ' PileSize unchanged.
-            If pos2 < Len(PileDesignation) AndAlso IsNumeric(Strings.Right(PileDesignation, Len(PileDesignation) - pos2)) Then
-                WeightPerFoot = Strings.Right(PileDesignation, Len(PileDesignation) - pos2)
+            If XPosition < Len(PileDesignation) AndAlso IsNumeric(Strings.Right(PileDesignation, Len(PileDesignation) - XPosition)) Then
+                WeightPerFoot = Strings.Right(PileDesignation, Len(PileDesignation) - XPosition)
             Else
                 WeightPerFoot = 0
                 Exit Sub
@@ -1051,16 +1051,16 @@ Public Class MainWindow
 
             'Get the Pile number which are the chars betweeen the H and the x
             Dim tmpPileSize As String = ""
-            ff = 0
+            CharIndex = 0
             ' Runs at least once and keeps only digit characters, so letters before the size are
             ' skipped.
             Do
-                ff = ff + 1
-                TextGV = Mid(PileDesignation, ff, 1)
-                If IsNumeric(TextGV) Then
-                    tmpPileSize = tmpPileSize & TextGV
+                CharIndex = CharIndex + 1
+                Character = Mid(PileDesignation, CharIndex, 1)
+                If IsNumeric(Character) Then
+                    tmpPileSize = tmpPileSize & Character
                 End If
-            Loop Until ff >= pos2 - 1
+            Loop Until CharIndex >= XPosition - 1
 
             If tmpPileSize <> "" And IsNumeric(tmpPileSize) Then
                 PileSize = CSng(tmpPileSize)
