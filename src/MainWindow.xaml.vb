@@ -344,7 +344,7 @@ Public Class MainWindow
         End If
         If IsNumeric(txtCapacity.Text) Then
             ' Tons of 2000 lb to pounds.
-            txtCapacityvalue = TxtCapacity.Text * 2000
+            txtCapacityvalue = txtCapacity.Text * 2000
             If metric = True Then txtCapacityvalue = ConvertInputs(txtCapacityvalue, "ton-kN")
         Else
             CanCalc = False
@@ -1590,7 +1590,6 @@ Public Class MainWindow
         Dim CalcImperial As Boolean
         ' Exits during loading, so the defaults are not converted when imperial is first checked.
         If m_Loaded = False Then Exit Sub
-        CalcImperial = True
         If optMetric.IsChecked Then
             CalcImperial = False
         Else
@@ -1685,19 +1684,19 @@ Public Class MainWindow
         MaxPotential.Text = Format(ConvertInputs(MaxPotential.Text, "ft.lb-Joules", CalcImperial), "###############0")
         If CalcImperial = True Then
             m_PileArea = Format(ConvertInputs(m_PileArea, "in²-mm²", CalcImperial), "###############0.000")
-            ' This reads as Not (IsNumeric(...) = False), so only numeric boxes are converted.
-            If Not IsNumeric(txtPileArea_H.Text) = False Then
+            ' Only numeric boxes are converted.
+            If IsNumeric(txtPileArea_H.Text) Then
                 txtPileArea_H.Text = Format(ConvertInputs(txtPileArea_H.Text, "in²-mm²", CalcImperial), "###############0.000")
             End If
-            If Not IsNumeric(txtPileArea_O.Text) = False Then
+            If IsNumeric(txtPileArea_O.Text) Then
                 txtPileArea_O.Text = Format(ConvertInputs(txtPileArea_O.Text, "in²-mm²", CalcImperial), "###############0.000")
             End If
         Else
             m_PileArea = Format(ConvertInputs(m_PileArea, "in²-mm²", CalcImperial), "###############0")
-            If Not IsNumeric(txtPileArea_H.Text) = False Then
+            If IsNumeric(txtPileArea_H.Text) Then
                 txtPileArea_H.Text = Format(ConvertInputs(txtPileArea_H.Text, "in²-mm²", CalcImperial), "###############0")
             End If
-            If Not IsNumeric(txtPileArea_O.Text) = False Then
+            If IsNumeric(txtPileArea_O.Text) Then
                 txtPileArea_O.Text = Format(ConvertInputs(txtPileArea_O.Text, "in²-mm²", CalcImperial), "###############0")
             End If
         End If
@@ -1711,16 +1710,12 @@ Public Class MainWindow
         ' In pile-set mode these boxes hold blow counts, so they are not converted as loads.
         If optCalcPileSet.IsChecked = False Then
             If IsNumeric(txtWorkingLoad_Min.Text) And Not txtWorkingLoad_Min.Text = "" Then
-                If IsNumeric(txtWorkingLoad_Min.Text) Then
-                    txtWorkingLoad_Min.Text = Format(ConvertInputs(txtWorkingLoad_Min.Text, "ton-kN", CalcImperial), "##################0.0")
-                End If
+                txtWorkingLoad_Min.Text = Format(ConvertInputs(txtWorkingLoad_Min.Text, "ton-kN", CalcImperial), "##################0.0")
             Else
                 txtWorkingLoad_Min.Text = ""
             End If
             If IsNumeric(txtWorkingLoad_Max.Text) And Not txtWorkingLoad_Max.Text = "" Then
-                If IsNumeric(txtWorkingLoad_Max.Text) Then
-                    txtWorkingLoad_Max.Text = Format(ConvertInputs(txtWorkingLoad_Max.Text, "ton-kN", CalcImperial), "##################0.0")
-                End If
+                txtWorkingLoad_Max.Text = Format(ConvertInputs(txtWorkingLoad_Max.Text, "ton-kN", CalcImperial), "##################0.0")
             Else
                 txtWorkingLoad_Max.Text = ""
             End If
@@ -1742,16 +1737,12 @@ Public Class MainWindow
             End If
         End If
         If txtSteelOD.Text <> "" And IsNumeric(txtSteelOD.Text) Then
-            If IsNumeric(txtSteelOD.Text) Then
-                txtSteelOD.Text = Format(ConvertInputs(txtSteelOD.Text, "in-mm", CalcImperial), "##############0.0")
-            End If
+            txtSteelOD.Text = Format(ConvertInputs(txtSteelOD.Text, "in-mm", CalcImperial), "##############0.0")
         Else
             txtSteelOD.Text = ""
         End If
         If txtSteelThk.Text <> "" And IsNumeric(txtSteelThk.Text) Then
-            If IsNumeric(txtSteelThk.Text) Then
-                txtSteelThk.Text = Format(ConvertInputs(txtSteelThk.Text, "in-mm", CalcImperial), "##############0.0")
-            End If
+            txtSteelThk.Text = Format(ConvertInputs(txtSteelThk.Text, "in-mm", CalcImperial), "##############0.0")
         End If
         txtSteelPileWeight.Text = ConvertInputs(m_PileWeight, "lb-kg", CalcImperial)
         If txtSteelThk.Text <> "" And IsNumeric(txtSteelThk.Text) Then
