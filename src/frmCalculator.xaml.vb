@@ -180,7 +180,7 @@ Partial Public Class frmCalculator
     ''' sender is read late-bound, so every button listed here must expose ButtonText. "C" skips
     ''' DoKeyPress so it never goes through the "0" placeholder check.
     ''' </summary>
-    Private Sub btn0_MouseLeftButtonDown(ByVal sender As System.Object, ByVal e As System.Windows.Input.MouseButtonEventArgs) Handles btnMultiply.MouseLeftButtonDown, btnSubtract.MouseLeftButtonDown, btnDivide.MouseLeftButtonDown, btnAdd.MouseLeftButtonDown, btnPeriod.MouseLeftButtonDown, btnEquals.MouseLeftButtonDown, btn9.MouseLeftButtonDown, btn8.MouseLeftButtonDown, btn7.MouseLeftButtonDown, btn6.MouseLeftButtonDown, btn5.MouseLeftButtonDown, btn4.MouseLeftButtonDown, btn3.MouseLeftButtonDown, btn2.MouseLeftButtonDown, btn1.MouseLeftButtonDown, btn0.MouseLeftButtonDown, btnClear.MouseLeftButtonDown
+    Private Sub CalculatorButton_MouseLeftButtonDown(ByVal sender As System.Object, ByVal e As System.Windows.Input.MouseButtonEventArgs) Handles btnMultiply.MouseLeftButtonDown, btnSubtract.MouseLeftButtonDown, btnDivide.MouseLeftButtonDown, btnAdd.MouseLeftButtonDown, btnPeriod.MouseLeftButtonDown, btnEquals.MouseLeftButtonDown, btn9.MouseLeftButtonDown, btn8.MouseLeftButtonDown, btn7.MouseLeftButtonDown, btn6.MouseLeftButtonDown, btn5.MouseLeftButtonDown, btn4.MouseLeftButtonDown, btn3.MouseLeftButtonDown, btn2.MouseLeftButtonDown, btn1.MouseLeftButtonDown, btn0.MouseLeftButtonDown, btnClear.MouseLeftButtonDown
         'This sub handles all the 1 - 0 buttons and all the basic mathematic functions
         'This way the first 3 lines of code don't need to be repeated a whole bunch of times
         If Not (sender.ButtonText = "C") Then
@@ -314,21 +314,21 @@ Partial Public Class frmCalculator
         ' selected, which is why the Nothing check above is needed.
         Dim strConv As String = cmbConversion.SelectedItem.ToString
         Dim strMid = "to or from"
-        Dim StrCol1 As String = ""
+        Dim strCol1 As String = ""
         Dim strCol2 As String = ""
-        Dim strTopPos As Integer = 0
-        Dim strMidPos As Integer = 0
+        Dim intTopPos As Integer = 0
+        Dim intMidPos As Integer = 0
         ' Item text must read "abbr (A to or from B)". For "lb-kg (pounds to or from kilograms)",
         ' "(" is at 7 and "to or from" at 15. Col1 is Mid(8, 7) = "pounds", and Col2 is Mid(25,
         ' 10) = "kilograms". That length stops before the closing ")".
-        strTopPos = InStr(strConv, "(")
-        strMidPos = InStr(strConv, strMid)
+        intTopPos = InStr(strConv, "(")
+        intMidPos = InStr(strConv, strMid)
         ' Text lacking "(" or "to or from" cannot be split, so both buttons show "Error!".
-        If Not strMidPos = 0 And Not strTopPos = 0 Then
-            StrCol1 = Trim(Mid(strConv, strTopPos + 1, strMidPos - strTopPos - 1))
-            strCol2 = Trim(Mid(strConv, strMidPos + Len(strMid), Len(strConv) - strMidPos - Len(strMid)))
-            btnForward.Content = "Convert " & StrCol1 & " to " & strCol2
-            btnReverse.Content = "Convert " & strCol2 & " to " & StrCol1
+        If Not intMidPos = 0 And Not intTopPos = 0 Then
+            strCol1 = Trim(Mid(strConv, intTopPos + 1, intMidPos - intTopPos - 1))
+            strCol2 = Trim(Mid(strConv, intMidPos + Len(strMid), Len(strConv) - intMidPos - Len(strMid)))
+            btnForward.Content = "Convert " & strCol1 & " to " & strCol2
+            btnReverse.Content = "Convert " & strCol2 & " to " & strCol1
         Else
             btnForward.Content = "Error!"
             btnReverse.Content = "Error!"
