@@ -331,21 +331,21 @@ Public Class MainWindow
         ' converted to imperial first, and only the outputs are converted back.
         If m_Loaded = False Then Exit Sub
         Dim metric As Boolean = optMetric.IsChecked
-        Dim txtEnergyvalue As Single = 0 'Joules
-        Dim txtCapacityvalue As Single = 0 'kN
-        Dim txtPenetrationValue As Double = 0 'mm
+        Dim EnergyValue As Single = 0 'ft·lb
+        Dim CapacityValue As Single = 0 'lb
+        Dim PenetrationValue As Double = 0 'in
         Dim CanCalc As Boolean = True
 
         If IsNumeric(txtEnergy.Text) Then
-            txtEnergyvalue = txtEnergy.Text
-            If metric = True Then txtEnergyvalue = ConvertInputs(txtEnergyvalue, "ft.lb-Joules")
+            EnergyValue = txtEnergy.Text
+            If metric = True Then EnergyValue = ConvertInputs(EnergyValue, "ft.lb-Joules")
         Else
             CanCalc = False
         End If
         If IsNumeric(txtCapacity.Text) Then
             ' Tons of 2000 lb to pounds.
-            txtCapacityvalue = txtCapacity.Text * 2000
-            If metric = True Then txtCapacityvalue = ConvertInputs(txtCapacityvalue, "ton-kN")
+            CapacityValue = txtCapacity.Text * 2000
+            If metric = True Then CapacityValue = ConvertInputs(CapacityValue, "ton-kN")
         Else
             CanCalc = False
         End If
@@ -355,24 +355,24 @@ Public Class MainWindow
         If CanCalc = True Then
             ' For example, E 20000 ft·lb and R 50 tons (100000 lb) give 0.4 − 0.1 = 0.3 in per
             ' blow. That shows as 3.0 per 10 blows and 3.3 blows.
-            txtPenetrationValue = (2 * txtEnergyvalue / txtCapacityvalue) - 0.1
+            PenetrationValue = (2 * EnergyValue / CapacityValue) - 0.1
             'only the input values were converted from SI to French,  
             'now the output answers must be converted back to SI if appropriated
             If metric = True Then
                 ' × 10 gives the set per 10 blows, matching the report label.
-                txtInches.Text = Format(ConvertInputs(txtPenetrationValue * 10, "in-mm", False), "###########0.0")
+                txtInches.Text = Format(ConvertInputs(PenetrationValue * 10, "in-mm", False), "###########0.0")
             Else
-                txtInches.Text = Format(txtPenetrationValue * 10, "###########0.0")
+                txtInches.Text = Format(PenetrationValue * 10, "###########0.0")
             End If
 
             'Next stage in answers is to calculate the blows per inch.  6" of ground per blow will take 1/.6 blows/in to move the ground
             'need to prevent a zero divide
-            If txtPenetrationValue = 0 Then
+            If PenetrationValue = 0 Then
                 ' Only an exact zero is caught. A negative set still produces a negative blow
                 ' count.
                 txtBlows.Text = "N/A"
             Else
-                txtBlows.Text = Format(1 / txtPenetrationValue, "###########0.0")
+                txtBlows.Text = Format(1 / PenetrationValue, "###########0.0")
                 m_WasCalculated = True
             End If
         Else
